@@ -1,0 +1,9 @@
+namespace Extreme.Mathematics.LinearAlgebra.Providers
+{
+	public sealed class SerialX86Lapack : Lapack
+	{
+		public SerialX86Lapack()
+		{
+		}
+	}
+}

@@ -1,0 +1,26 @@
+namespace Extreme.Mathematics.SignalProcessing {
+    public sealed class ParallelX86FftProvider : FftProvider {
+        public sealed override Fft Create1DRealFft(int length) {
+            Fft fft = new ParallelX86Fft(FftDomain.Real, length);
+            return fft;
+        }
+
+        public sealed override Fft Create1DComplexFft(int length) {
+            Fft fft = new ParallelX86Fft(FftDomain.Complex, length);
+            return fft;
+        }
+
+        public sealed override Fft2D Create2DRealFft(int length1, int length2) {
+            Fft2D fft = new ParallelX86Fft2D(FftDomain.Real, length1, length2);
+            return fft;
+        }
+
+        public sealed override Fft2D Create2DComplexFft(int length1, int length2) {
+            Fft2D fft = new ParallelX86Fft2D(FftDomain.Complex, length1, length2);
+            return fft;
+        }
+
+        public ParallelX86FftProvider() {
+        }
+    }
+}
