@@ -23,7 +23,7 @@ namespace Extreme.Mathematics.LinearAlgebra.Providers
 			blasLevel2 = new SerialX86BlasLevel2();
 			blasLevel3 = new SerialX86BlasLevel3();
 			lapack = new SerialX86Lapack();
-			sparseBlas = null;
+			sparseBlas = new SerialX86SparseBlas();
 
 			complexBlasLevel1 = new SerialX86ComplexBlasLevel1();
 			complexBlasLevel2 = new SerialX86ComplexBlasLevel2();

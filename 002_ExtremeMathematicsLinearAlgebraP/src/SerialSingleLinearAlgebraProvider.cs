@@ -1,3 +1,5 @@
+using System;
+
 namespace Extreme.Mathematics.LinearAlgebra.Providers
 {
     public sealed class SerialX86SingleLinearAlgebraProvider : SingleLinearAlgebraProvider
@@ -20,7 +22,7 @@ namespace Extreme.Mathematics.LinearAlgebra.Providers
             this.blasLevel2 = new SerialX86SingleBlasLevel2();
             this.blasLevel3 = new SerialX86SingleBlasLevel3();
             this.lapack = new SerialX86SingleLapack();
-            this.sparseBlas = null;
+            this.sparseBlas = new SerialX86SingleSparseBlas();
 
             this.complexBlasLevel1 = new NativeComplexBlasLevel1();
             this.complexBlasLevel2 = new NativeComplexBlasLevel2();
@@ -162,14 +164,34 @@ namespace Extreme.Mathematics.LinearAlgebra.Providers
 
         public override void Scscmv(TransposeOperation transA, int m, int k, float alpha, MatrixStructure structure, MatrixTriangleMode triangleMode, MatrixDiagonalMode diagonalMode, float[] a, int[] indx, int[] pntrb, int[] pntre, float[] x, int xOffset, int incx, float beta, float[] y, int yOffset, int incy)
         {
+            double[] result = ToDouble(y);
+            CompressedSparseColumn.Multiply(transA, m, 1, k, alpha, structure, triangleMode, diagonalMode, ToDouble(a), indx, pntrb, pntre, ToDouble(x), xOffset, incx, 0, beta, result, yOffset, incy, 0);
+            CopyBack(result, y);
         }
 
         public override void Scscsv(TransposeOperation transA, int m, float alpha, MatrixStructure structure, MatrixTriangleMode triangleMode, MatrixDiagonalMode diagonalMode, float[] a, int[] indx, int[] pntrb, int[] pntre, float[] x, int xOffset, int incx, float[] y, int yOffset, int incy)
         {
+            double[] result = ToDouble(y);
+            CompressedSparseColumn.Solve(transA, m, alpha, structure, triangleMode, diagonalMode, ToDouble(a), indx, pntrb, pntre, ToDouble(x), xOffset, incx, result, yOffset, incy);
+            CopyBack(result, y);
         }
 
         public override void Scscmm(TransposeOperation transA, int m, int n, int k, float alpha, MatrixStructure structure, MatrixTriangleMode triangleMode, MatrixDiagonalMode diagonalMode, float[] a, int[] indx, int[] pntrb, int[] pntre, float[] b, int bOffset, int ldb, float beta, float[] c, int cOffset, int ldc)
         {
+            double[] result = ToDouble(c);
+            CompressedSparseColumn.Multiply(transA, m, n, k, alpha, structure, triangleMode, diagonalMode, ToDouble(a), indx, pntrb, pntre, ToDouble(b), bOffset, 1, ldb, beta, result, cOffset, 1, ldc);
+            CopyBack(result, c);
+        }
+
+        private static double[] ToDouble(float[] values)
+        {
+            return Array.ConvertAll(values, value => (double)value);
+        }
+
+        private static void CopyBack(double[] values, float[] target)
+        {
+            for (int i = 0; i < target.Length; i++)
+                target[i] = (float)values[i];
         }
     }
 }
