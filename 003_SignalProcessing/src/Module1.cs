@@ -88,22 +88,27 @@ internal unsafe partial class Module1 {
     [SuppressUnmanagedCodeSecurity]
     public static extern int __FrameUnwindFilter(_EXCEPTION_POINTERS* pointers);
 
+    [DllImport("mkl_rt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int DftiFreeDescriptor(DFTI_DESCRIPTOR** descriptor);
 
+    [DllImport("mkl_rt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int DftiCommitDescriptor(DFTI_DESCRIPTOR* descriptor);
 
+    [DllImport("libc")]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* malloc(uint size);
 
+    [DllImport("libc")]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void free(void* block);
 
+    [DllImport("libc")]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* memcpy(void* destination, void* source, uint count);

@@ -1,0 +1,8 @@
+namespace Extreme.Mathematics.SignalProcessing
+{
+	public enum FftDomain
+	{
+		Real,
+		Complex
+	}
+}
