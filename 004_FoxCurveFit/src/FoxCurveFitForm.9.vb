@@ -479,37 +479,37 @@ Partial Public Class FoxCurveFitForm
             RasDataset = RasEnumDataset.Next
             Dim sHoldName As String = ""
             Select Case AnalysisType
-                Case FoxCurveFitAnalysisType.AdjustedRSquared
+                Case FoxCurveFitAnalysisType.Adjusted_R_Squared
                     sHoldName = "Adjusted R Squared.img"
-                Case FoxCurveFitAnalysisType.AIC
+                Case FoxCurveFitAnalysisType.Akaike_Information_Criterion
                     sHoldName = "Akaike Information Criterion (AIC).img"
-                Case FoxCurveFitAnalysisType.BIC
+                Case FoxCurveFitAnalysisType.Bayesian_Information_Criterion
                     sHoldName = "Bayesian Information Criterion (BIC).img"
-                Case FoxCurveFitAnalysisType.CoefficientOfVariation
+                Case FoxCurveFitAnalysisType.Coefficient_Of_Variation
                     sHoldName = "Coefficient Of Variation (CV).img"
-                Case FoxCurveFitAnalysisType.FStat
+                Case FoxCurveFitAnalysisType.F_Statistic
                     sHoldName = "F Statistic.img"
-                Case FoxCurveFitAnalysisType.LogLikelihood
+                Case FoxCurveFitAnalysisType.Log_likelihood
                     sHoldName = "Log-likelihood.img"
-                Case FoxCurveFitAnalysisType.PValue
+                Case FoxCurveFitAnalysisType.P_Value
                     sHoldName = "P Value.img"
-                Case FoxCurveFitAnalysisType.ParameterPValue
+                Case FoxCurveFitAnalysisType.Parameter_p_Value
                     sHoldName = "Parameter " & GetParameterName(ParameterIndex) & ", p Value.img"
-                Case FoxCurveFitAnalysisType.ParameterStdError
+                Case FoxCurveFitAnalysisType.Parameter_standard_error
                     sHoldName = "Parameter " & GetParameterName(ParameterIndex) & ", Standard Error.img"
-                Case FoxCurveFitAnalysisType.ParameterTStat
+                Case FoxCurveFitAnalysisType.Parameter_t_statistic
                     sHoldName = "Parameter " & GetParameterName(ParameterIndex) & ", t-statistic.img"
-                Case FoxCurveFitAnalysisType.ParameterValue
+                Case FoxCurveFitAnalysisType.Parameter_Value
                     sHoldName = "Parameter " & GetParameterName(ParameterIndex) & ", Value.img"
-                Case FoxCurveFitAnalysisType.RSquared
+                Case FoxCurveFitAnalysisType.R_Squared
                     sHoldName = "R Squared.img"
-                Case FoxCurveFitAnalysisType.StdError
+                Case FoxCurveFitAnalysisType.Standard_Error
                     sHoldName = "Standard Error.img"
-                Case FoxCurveFitAnalysisType.ResidualError
+                Case FoxCurveFitAnalysisType.Residual_Error
                     ' The residual index is zero-based, but file numbering starts at 1, so index 0
                     ' opens "Residual Error Data Point 1.img".
                     sHoldName = "Residual Error Data Point " & CStr(ResidualErrorIndex + 1) & ".img"
-                Case FoxCurveFitAnalysisType.RSS
+                Case FoxCurveFitAnalysisType.Residual_Sum_Of_Squares
                     sHoldName = "Residual Sum Of Squares.img"
             End Select
             AddMsg("Opening Null Raster: " & sHoldName, True, True)

@@ -29,7 +29,7 @@ Partial Public Class FoxCurveFitForm
     Private m_MapDocument As IMxDocument 'for adding outputs to map
     Private m_MessageStream As FileStream
     Private m_MessageStreamWriter As StreamWriter
-    Private m_NoData As Single
+    Private m_NoData As Single = -999999999
     Private m_TotalNumberOfOutputs As Integer
     Private m_Running As Boolean
 
