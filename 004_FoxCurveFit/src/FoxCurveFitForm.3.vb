@@ -50,7 +50,7 @@ Partial Public Class FoxCurveFitForm
         Try
             Dim DGVValue As Object = dgvInputs.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
             If Not IsNumeric(DGVValue) Then
-                
+                dgvInputs.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = vbNull
                 tbxMsg.Text = "Invalid value."
             End If
         Catch ex As Exception

@@ -167,16 +167,21 @@ Public Class FormTabTests
             Dim Checks = Function() Boxes.Where(Function(b) b.Checked).Count() +
                 R.Table("dtParameters").Rows.Cast(Of DataRow).Sum(Function(row) row.ItemArray.Skip(1).Count(Function(v) CBool(v))) +
                 R.Table("dtResiduals").Rows.Cast(Of DataRow).Count(Function(row) CBool(row(0)))
-            ' A plain click (no Ctrl held here) changes its own box only.
+            ' A plain click changes its own box only.
             R.Ctl(Of CheckBox)("chkAIC").Checked = True
             Assert.Equal(2, Checks())
-            ' A Ctrl-click hands the clicked box's new state to ToggleCheckboxes.
-            R.Call("ToggleCheckboxes", True)
-            ' Every enabled box (CV is off for the power model), 2 parameters x 4 and 6 residuals.
-            Assert.Equal(Boxes.Count - 1 + 8 + 6, Checks())
-            Assert.False(R.Ctl(Of CheckBox)("chkCV").Checked)
-            R.Call("ToggleCheckboxes", False)
-            Assert.Equal(0, Checks())
+            ' A Ctrl-click sets every enabled output to the clicked box's new state.
+            Try
+                Rig.HoldCtrl(True)
+                R.Ctl(Of CheckBox)("chkStandardError").Checked = True
+                ' Every box but CV (off for the power model), 2 parameters x 4 and 6 residuals.
+                Assert.Equal(Boxes.Count - 1 + 8 + 6, Checks())
+                Assert.False(R.Ctl(Of CheckBox)("chkCV").Checked)
+                R.Ctl(Of CheckBox)("chkAIC").Checked = False
+                Assert.Equal(0, Checks())
+            Finally
+                Rig.HoldCtrl(False)
+            End Try
         End Using
     End Sub
 

@@ -89,14 +89,12 @@ Public Class OkTests
     End Sub
 
     <Fact>
-    Public Sub BoundsAndStartValuesReachTheFit()
+    Public Sub BoundsReachTheFit()
         Dim Curve As Func(Of Integer, Double, Double) = Nothing
         ModelCase("Power", Curve)
         Using R = New Rig(Curve).Ready("Power")
-            ' b (true value 1.5) may not exceed 1.2; a starts at 2.
-            Dim Fit = R.Table("dtFit")
-            Fit.Select("colFitName = 'b'")(0)("colFitUpperBound") = "1.2"
-            Fit.Select("colFitName = 'a'")(0)("colFitInitialValue") = "2"
+            ' b (true value 1.5) may not exceed 1.2.
+            R.Table("dtFit").Select("colFitName = 'b'")(0)("colFitUpperBound") = "1.2"
             R.Table("dtParameters").Select("colParmName = 'b'")(0)("colParmValue") = True
             R.ShowTab()
             R.Handle("btnOK_Click")

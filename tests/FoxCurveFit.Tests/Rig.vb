@@ -144,6 +144,17 @@ Public NotInheritable Class Rig
         Handle("TC_SelectedIndexChanged")
     End Sub
 
+    ''' <summary>
+    ''' Holds down (or lets go of) Ctrl for Control.ModifierKeys: nobody presses keys under xvfb, so the
+    ''' key state that Mono's X11 driver keeps is set here.
+    ''' </summary>
+    Public Shared Sub HoldCtrl(ByVal Down As Boolean)
+        Dim Asm = GetType(Form).Assembly
+        Dim Keyboard = Asm.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Dim State = CType(Asm.GetType("System.Windows.Forms.X11Keyboard").GetField("key_state_table", Flags).GetValue(Keyboard), Byte())
+        State(Keys.ControlKey) = If(Down, CByte(&H80), CByte(0))
+    End Sub
+
     Public ReadOnly Property OkEnabled As Boolean
         Get
             Return Ctl(Of Button)("btnOK").Enabled

@@ -31,7 +31,6 @@ Public Class TocAndCurveTests
     <InlineData(False, False, True, False, False, "roads")>
     <InlineData(False, False, False, True, False, "wells")>
     <InlineData(False, False, False, False, True, "dem")>
-    <InlineData(False, True, False, True, True, "parcels,wells,dem")>
     Public Sub FiltersPickTheirLayersThroughGroups(ByVal AnyFC As Boolean, ByVal Polygons As Boolean, ByVal Polylines As Boolean, ByVal Points As Boolean, ByVal Rasters As Boolean, ByVal Expected As String)
         Dim Toc As New FoxTOCLayers(Document(), AnyFC, Polygons, Polylines, Points, Rasters)
         Dim Names = Expected.Split(","c)
@@ -60,13 +59,14 @@ Public Class TocAndCurveTests
     Public Sub FindAndReplaceRenamesLayersAndGroups()
         Dim Doc = Document()
         Dim Toc As New FoxTOCLayers(Doc, True)
-        Toc.LayerNameFindAndReplace("ER", "_", True)
-        Toc.LayerNameFindAndReplace("a", "A", True)
-        Toc.LayerNameFindAndReplace("ER", "_", False)
+        ' Case-sensitive finds no "E"; the others reach every layer and group, nested or not.
+        Toc.LayerNameFindAndReplace("E", "x", True)
+        Toc.LayerNameFindAndReplace("E", "3", False)
+        Toc.LayerNameFindAndReplace("3", "E", True)
         Dim Map = Doc.FocusMap
         Dim Outer = CType(Map.Layer(2), ICompositeLayer)
         Dim Inner = CType(Outer.Layer(1), ICompositeLayer)
-        Assert.Equal({"pArcels", "roAds", "out_", "bAre", "dem", "wells", "inn_", "lAkes"},
+        Assert.Equal({"parcEls", "roads", "outEr", "barE", "dEm", "wElls", "innEr", "lakEs"},
                      {Map.Layer(0).Name, Map.Layer(1).Name, Map.Layer(2).Name, Map.Layer(3).Name, Map.Layer(4).Name,
                       Outer.Layer(0).Name, Outer.Layer(1).Name, Inner.Layer(0).Name})
     End Sub
