@@ -269,11 +269,10 @@ Partial Public Class FoxCurveFitForm
         Try
 
             If IsNumeric(tbxNoData.Text) Then
-                ' CInt rounds to the nearest integer, with halves going to even, so 2.5 gives 2.
-                ' Text outside the Int32 range throws, and the Catch resets to -999999999.
-                m_NoData = CInt(tbxNoData.Text)
-                Dim primeLow As Single = Single.Parse("-3.4E+38")
-                Dim primeHigh As Single = Single.Parse("3.4E+38")
+                ' A value beyond the Single range is clamped below.
+                m_NoData = CDbl(tbxNoData.Text)
+                Dim primeLow As Single = Single.Parse("-3.4E+38", Globalization.CultureInfo.InvariantCulture)
+                Dim primeHigh As Single = Single.Parse("3.4E+38", Globalization.CultureInfo.InvariantCulture)
                 ' The clamps sit just inside the Single range (about ±3.4028E+38).
                 If m_NoData > primeHigh Then
                     tbxNoData.Text = primeHigh

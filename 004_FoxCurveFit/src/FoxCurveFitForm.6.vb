@@ -38,6 +38,8 @@ Partial Public Class FoxCurveFitForm
                     RetVal = ERM.GetAkaikeInformationCriterion()
                 Case FoxCurveFitAnalysisType.Bayesian_Information_Criterion
                     RetVal = ERM.GetBayesianInformationCriterion()
+                Case FoxCurveFitAnalysisType.Coefficient_Of_Variation
+                    RetVal = ERM.CoefficientOfVariation
                 Case FoxCurveFitAnalysisType.F_Statistic
                     RetVal = ERM.FStatistic
                 Case FoxCurveFitAnalysisType.Log_likelihood
@@ -300,8 +302,8 @@ Partial Public Class FoxCurveFitForm
     End Sub
 
     ''' <summary>
-    ''' Same mapping as the exponential getter but without the convergence check, so values from
-    ''' unconverged fits are still written.
+    ''' Same mapping as the exponential getter but without the convergence check: with convergence
+    ''' required, GetUnivariateModel already gives Nothing for an unconverged fit.
     ''' </summary>
     Private Function GetLogisticRegressionModelValue(ByVal LogRM As NonlinearRegressionModel, ByVal AnalysisType As FoxCurveFitAnalysisType, ByVal ParameterIndex As Integer, ByVal ResidualErrorIndex As Integer, ByVal CIIndex As Integer) As Object
         Try

@@ -165,7 +165,7 @@ Partial Public Class FoxCurveFitForm
             Dim Color As IColor = Nothing
             Dim MultiRamp As IMultiPartColorRamp = New MultiPartColorRamp
             Dim i As Integer = 0
-            If intZeroLocation = 0 Then
+            If intZeroLocation = 100 Then
                 ARamp.Size = 100
                 Color = New RgbColor
                 Color.RGB = RGB(250, 250, 200)
@@ -174,7 +174,7 @@ Partial Public Class FoxCurveFitForm
                 ARamp.ToColor = Color
                 ARamp.CreateRamp(True)
                 MultiRamp.AddRamp(ARamp)
-            ElseIf intZeroLocation = 100 Then
+            ElseIf intZeroLocation = 0 Then
                 ARamp.Size = 100
                 Color = New RgbColor
                 Color.RGB = RGB(0, 0, 255)
@@ -199,6 +199,8 @@ Partial Public Class FoxCurveFitForm
                 ARamp.CreateRamp(True)
                 If ARamp.Size > 1 Then
                     For i = 0 To ARamp.Size - 1
+                        ' Each piece is a ramp of its own: the multi-part ramp keeps the ramps it is given.
+                        SRamp = New AlgorithmicColorRamp With {.Algorithm = esriColorRampAlgorithm.esriCIELabAlgorithm, .Size = 4}
                         SRamp.FromColor = ARamp.Color(i)
                         If i < ARamp.Size - 1 Then
                             SRamp.ToColor = ARamp.Color(i + 1)
@@ -220,6 +222,7 @@ Partial Public Class FoxCurveFitForm
                 ARamp.CreateRamp(True)
                 If ARamp.Size > 1 Then
                     For i = 0 To ARamp.Size - 1
+                        SRamp = New AlgorithmicColorRamp With {.Algorithm = esriColorRampAlgorithm.esriCIELabAlgorithm, .Size = 4}
                         SRamp.FromColor = ARamp.Color(i)
                         If i < ARamp.Size - 1 Then
                             SRamp.ToColor = ARamp.Color(i + 1)
@@ -545,8 +548,8 @@ Partial Public Class FoxCurveFitForm
                 Dim d0 As Double = CDbl(X)
                 ' ±3.4E+38 is just inside the single-precision range, so finite values beyond it
                 ' are clamped rather than overflowing. For example, 1E+40 is stored as 3.4E+38.
-                Dim dPositiveInf As Double = Double.Parse("3.4E+38")
-                Dim dNegativeInf As Double = Double.Parse("-3.4E+38")
+                Dim dPositiveInf As Double = Double.Parse("3.4E+38", Globalization.CultureInfo.InvariantCulture)
+                Dim dNegativeInf As Double = Double.Parse("-3.4E+38", Globalization.CultureInfo.InvariantCulture)
                 If Not Double.IsNaN(d0) And Not Double.IsInfinity(d0) Then
                     If d0 > dPositiveInf Then
                         Return dPositiveInf

@@ -196,7 +196,7 @@ Public Class FoxTOCLayers
                 If CaseSensitive = True Then
                     L.Name = L.Name.Replace(strFind, strReplace)
                 Else
-                    L.Name = L.Name.Replace(strFind.ToLower, strReplace)
+                    L.Name = Replace(L.Name, strFind, strReplace, Compare:=CompareMethod.Text)
                 End If
 
                 pGroupLayer = L
@@ -209,7 +209,7 @@ Public Class FoxTOCLayers
                             If CaseSensitive = True Then
                                 tLayer.Name = tLayer.Name.Replace(strFind, strReplace)
                             Else
-                                tLayer.Name = tLayer.Name.Replace(strFind.ToLower, strReplace)
+                                tLayer.Name = Replace(tLayer.Name, strFind, strReplace, Compare:=CompareMethod.Text)
                             End If
                         End If
                     Next
@@ -220,7 +220,7 @@ Public Class FoxTOCLayers
                 If CaseSensitive = True Then
                     L.Name = L.Name.Replace(strFind, strReplace)
                 Else
-                    L.Name = L.Name.Replace(strFind.ToLower, strReplace)
+                    L.Name = Replace(L.Name, strFind, strReplace, Compare:=CompareMethod.Text)
                 End If
             End If
         Catch ex As Exception

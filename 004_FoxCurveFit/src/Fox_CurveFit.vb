@@ -62,8 +62,8 @@ Partial Public Class FoxCurveFitForm
                 ' Nothing, NaN, infinity and any value that fails conversion all become m_NoData.
                 ' Finite values are held within plus or minus 3.4E+38.
                 Dim value As Single = CSng(X)
-                Dim MaxValue As Single = Single.Parse("3.4E+38")
-                Dim MinValue As Single = Single.Parse("-3.4E+38")
+                Dim MaxValue As Single = Single.Parse("3.4E+38", Globalization.CultureInfo.InvariantCulture)
+                Dim MinValue As Single = Single.Parse("-3.4E+38", Globalization.CultureInfo.InvariantCulture)
 
                 If Not Single.IsNaN(value) And Not Single.IsInfinity(value) Then
                     If value > MaxValue Then
@@ -102,6 +102,9 @@ Partial Public Class FoxCurveFitForm
 
 
         Catch ex As Exception
+            ' The log cannot be written, so it is dropped; else LogError would call back here
+            ' without end.
+            m_MessageStreamWriter = Nothing
             LogError(ex)
         End Try
     End Sub
@@ -296,6 +299,10 @@ Partial Public Class FoxCurveFitForm
 
         Catch eX As Exception
             LogError(eX)
+            ' The log is released and OK is enabled again, so another run can start.
+            If Not m_MessageStream Is Nothing Then m_MessageStream.Close()
+            Me.m_Running = False
+            Me.btnOK.Enabled = True
         End Try
 
 

@@ -12,12 +12,6 @@ namespace Extreme.Statistics
 			this.degree = degree;
 		}
 
-		/// <summary>StandardError / mean of y.</summary>
-		public double CoefficientOfVariation
-		{
-			get { return StandardError / MeanY(); }
-		}
-
 		public override void Compute()
 		{
 			int n = Y.Length, p = degree + 1;

@@ -47,6 +47,12 @@ namespace Extreme.Statistics
 		/// <summary>Upper tail of FStatistic in F(p - 1, n - p).</summary>
 		public double PValue { get; private set; }
 
+		/// <summary>StandardError / mean of y.</summary>
+		public double CoefficientOfVariation
+		{
+			get { return StandardError / MeanY(); }
+		}
+
 		/// <summary>Log-likelihood of normal errors with variance RSS/n.</summary>
 		public double GetLogLikelihood()
 		{

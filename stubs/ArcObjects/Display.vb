@@ -126,30 +126,32 @@ Namespace Global.ESRI.ArcGIS.Display
     End Class
 
     ''' <summary>
-    ''' The parts' colours one after another. Each part's colours are copied when it is added, so a
-    ''' ramp that is changed and added again adds its new colours.
+    ''' The parts' colours one after another. The parts are kept as they are added, so a ramp that is
+    ''' changed after it was added changes that part too.
     ''' </summary>
     Public Class MultiPartColorRamp
         Implements IMultiPartColorRamp
 
-        Private ReadOnly m_Colors As New List(Of Integer)
+        Private ReadOnly m_Parts As New List(Of IColorRamp)
 
         Public ReadOnly Property Size As Integer Implements IColorRamp.Size
             Get
-                Return m_Colors.Count
+                Return m_Parts.Sum(Function(Part) Part.Size)
             End Get
         End Property
 
         Public ReadOnly Property Color(ByVal Index As Integer) As IColor Implements IColorRamp.Color
             Get
-                Return New RgbColor With {.RGB = m_Colors(Index)}
+                For Each Part As IColorRamp In m_Parts
+                    If Index < Part.Size Then Return Part.Color(Index)
+                    Index -= Part.Size
+                Next
+                Throw New ArgumentOutOfRangeException("Index")
             End Get
         End Property
 
         Public Sub AddRamp(ByVal Ramp As IColorRamp) Implements IMultiPartColorRamp.AddRamp
-            For i As Integer = 0 To Ramp.Size - 1
-                m_Colors.Add(Ramp.Color(i).RGB)
-            Next
+            m_Parts.Add(Ramp)
         End Sub
     End Class
 

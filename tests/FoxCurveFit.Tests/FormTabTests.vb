@@ -186,6 +186,22 @@ Public Class FormTabTests
     End Sub
 
     <Fact>
+    Public Sub NoDataValueIsKeptUnderACommaDecimalCulture()
+        Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+        Using R As New Rig
+            Try
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                R.Ctl(Of TextBox)("tbxNoData").Text = "-9999"
+                R.Handle("tbxNoData_Leave")
+                Assert.Equal(-9999.0, R.Form.NoDataValue)
+                Assert.Equal("-9999", R.Ctl(Of TextBox)("tbxNoData").Text)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = Culture
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OutputFolderIsTheFirstFreeCFNumber()
         Using R As New Rig
             R.ChooseFolder()

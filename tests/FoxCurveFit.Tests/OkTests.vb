@@ -1,5 +1,6 @@
 Imports ESRI.ArcGIS.Carto
 Imports ESRI.ArcGIS.DataSourcesRaster
+Imports ESRI.ArcGIS.Display
 
 ''' <summary>
 ''' OK: the per-pixel fit of each model on grids with a known answer per pixel (c = column 0..2),
@@ -43,6 +44,8 @@ Public Class OkTests
                 Row("colParmValue") = True
             Next
             R.Table("dtResiduals").Rows(0)("colResidualCheck") = True
+            Dim CV = R.Ctl(Of CheckBox)("chkCV")
+            CV.Checked = CV.Enabled
             R.Check("radDouble", DoublePrecision)
             R.Ctl(Of TextBox)("tbxNoData").Text = "-9999"
             R.Handle("tbxNoData_Leave")
@@ -58,9 +61,13 @@ Public Class OkTests
             Dim Settings = File.ReadAllText(Path.Combine(Folder, "settings.txt"))
             Assert.Contains("Type: " & Type, Settings)
             Assert.DoesNotContain("printed in red", Settings)
+            ' A message after the log is closed is dropped.
+            R.Call("WriteMessage", "late")
+            Assert.Equal(Log, File.ReadAllText(Path.Combine(Folder, "log.txt")))
 
             Dim Expected As New Dictionary(Of String, Func(Of Integer, Double)) From {
                 {"R Squared.img", Function(c) 1}, {"Residual Error Data Point 1.img", Function(c) 0}}
+            If CV.Checked Then Expected("Coefficient of Variation (CV).img") = Function(c) 0
             For Each P In Want
                 Expected("Parameter " & P.Key & ", Value.img") = P.Value
             Next
@@ -85,6 +92,22 @@ Public Class OkTests
             Assert.All(Added, Sub(l) Assert.Null(CType(CType(l, IRasterLayer).Raster, IRaster2).GetPixelValue(0, 2, 1)))
             Dim RSquared = CType(CType(Added.Single(Function(l) l.Name = "R Squared.img"), IRasterLayer).Renderer, IRasterStretchMinMax)
             Assert.True(RSquared.UseCustomStretchMinMax AndAlso RSquared.CustomStretchMax = 1)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResidualRampIsBlueBelowZeroAndRedAboveIt()
+        Dim Blue = RGB(0, 0, 255), Pale = RGB(250, 250, 200), Red = RGB(255, 0, 0)
+        Dim Near = Sub(Want As Integer, Got As Integer) Assert.True({0, 8, 16}.All(Function(s) Math.Abs(((Want >> s) And 255) - ((Got >> s) And 255)) <= 3), Hex(Got))
+        Using R As New Rig
+            ' The share of the value range above zero: the colours at the bottom and the top.
+            For Each C In {Tuple.Create(0.75F, Blue, Red), Tuple.Create(0.0F, Blue, Pale), Tuple.Create(1.0F, Pale, Red)}
+                Dim Ramp = CType(R.Call("GetCustomDivergentColorRamp", C.Item1), IColorRamp)
+                Near(C.Item2, Ramp.Color(0).RGB)
+                Near(C.Item3, Ramp.Color(Ramp.Size - 1).RGB)
+                ' Zero falls a quarter of the way up.
+                If C.Item1 = 0.75F Then Near(Pale, Ramp.Color(Ramp.Size \ 4).RGB)
+            Next
         End Using
     End Sub
 

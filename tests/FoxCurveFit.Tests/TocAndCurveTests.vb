@@ -66,9 +66,12 @@ Public Class TocAndCurveTests
         Dim Map = Doc.FocusMap
         Dim Outer = CType(Map.Layer(2), ICompositeLayer)
         Dim Inner = CType(Outer.Layer(1), ICompositeLayer)
-        Assert.Equal({"parcEls", "roads", "outEr", "barE", "dEm", "wElls", "innEr", "lakEs"},
-                     {Map.Layer(0).Name, Map.Layer(1).Name, Map.Layer(2).Name, Map.Layer(3).Name, Map.Layer(4).Name,
-                      Outer.Layer(0).Name, Outer.Layer(1).Name, Inner.Layer(0).Name})
+        Dim Names = Function() {Map.Layer(0).Name, Map.Layer(1).Name, Map.Layer(2).Name, Map.Layer(3).Name, Map.Layer(4).Name,
+                                Outer.Layer(0).Name, Outer.Layer(1).Name, Inner.Layer(0).Name}
+        Assert.Equal({"parcEls", "roads", "outEr", "barE", "dEm", "wElls", "innEr", "lakEs"}, Names())
+        ' Case-insensitive finds capitals too.
+        Toc.LayerNameFindAndReplace("e", "_", False)
+        Assert.Equal({"parc_ls", "roads", "out_r", "bar_", "d_m", "w_lls", "inn_r", "lak_s"}, Names())
     End Sub
 
     <Fact>
