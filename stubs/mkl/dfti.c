@@ -1,8 +1,8 @@
-/* Stand-in for the DFTI calls of Intel MKL (mkl_dfti.h), which 003_SignalProcessing
+/* Stand-in for the DFTI calls of Intel MKL (mkl_dfti.h), which Extreme.Mathematics.SignalProcessing
    calls through P/Invoke as "mkl_rt". MKL is not in Debian's main archive and not built
-   for Arm, so these six calls hand the work on to FFTW3. Only what 003 uses is here:
+   for Arm, so these six calls hand the work on to FFTW3. Only what it uses is here:
    double precision, out-of-place, complex-complex storage for real transforms, explicit
-   strides; no scale factors (003 applies 1/N itself). */
+   strides; no scale factors (the provider applies 1/N itself). */
 #include <stdarg.h>
 #include <stdlib.h>
 #include <fftw3.h>
@@ -52,7 +52,7 @@ MKL_LONG DftiSetValue(DFTI_DESCRIPTOR *d, int parameter, ...) {
         MKL_LONG *to = parameter == DFTI_INPUT_STRIDES ? d->in : d->out;
         for (int i = 0; i <= d->rank; i++) to[i] = strides[i];
     }
-    /* other settings (placement, storage) are the only ones 003 uses: nothing to keep */
+    /* other settings (placement, storage) are the only ones the provider uses: nothing to keep */
     va_end(ap);
     return 0;
 }
