@@ -4,7 +4,7 @@ using System.Security;
 
 // Members that Module1.cs uses: native start-up state, its helpers, and the DFTI calls.
 internal unsafe partial class Module1 {
-    internal static class b {
+    internal static class CrtImplementationDetails {
         internal static class Progress {
             internal enum State {
                 NotStarted,
@@ -45,52 +45,44 @@ internal unsafe partial class Module1 {
     internal static uint __native_vcclrit_reason = uint.MaxValue;
     internal static __enative_startup_state __native_startup_state;
 
-    // Default domain initialized.
-    internal static bool ah;
-    // Module initialized.
-    internal static bool ai;
-    // Native part initialized.
-    internal static bool aj;
-    // C runtime started (cleared by OnNativeExit through _cexit).
-    internal static bool at;
-    // Domains holding the module.
-    internal static int ak;
-    // The process exit list: size, begin, end (begin and end encoded).
-    internal static uint ax;
-    internal static delegate*<void>* ay;
-    internal static delegate*<void>* az;
+    internal static bool DefaultDomainInitialized;
+    internal static bool ModuleInitialized;
+    internal static bool NativeInitialized;
+    // Cleared by OnNativeExit through _cexit.
+    internal static bool CrtStarted;
+    internal static int DomainCount;
+    // The process exit list: begin and end are encoded.
+    internal static uint __exit_list_size_m;
+    internal static delegate*<void>* __onexitbegin_m;
+    internal static delegate*<void>* __onexitend_m;
 
-    internal static bool bi() {
+    internal static bool IsDefaultDomain() {
         return AppDomain.CurrentDomain.IsDefaultAppDomain();
     }
 
-    internal static bool bj() {
-        return IsDllMainStarted();
+    internal static void InitializeDefaultDomain() {
+        DefaultDomainInitialized = true;
     }
 
-    internal static void bm() {
-        ah = true;
+    internal static void InitializeModule(CrtImplementationDetails.LanguageSupport* support) {
+        ModuleInitialized = true;
+        NativeInitialized = true;
     }
 
-    internal static void cb(b.LanguageSupport* support) {
-        ai = true;
-        aj = true;
-    }
-
-    internal static void ce() {
+    internal static void UninitializeModule() {
         OnNativeExit(null);
-        ai = false;
+        ModuleInitialized = false;
     }
 
-    internal static void cq(object value) {
+    internal static void AllocateValueHandle(object value) {
         ValueHandle = GCHandle.ToIntPtr(GCHandle.Alloc(value)).ToPointer();
     }
 
-    internal static object cr() {
+    internal static object GetValueHandleTarget() {
         return ValueHandle == null ? null : GCHandle.FromIntPtr(new IntPtr(ValueHandle)).Target;
     }
 
-    internal static void cs() {
+    internal static void FreeValueHandle() {
         if (ValueHandle != null) {
             GCHandle.FromIntPtr(new IntPtr(ValueHandle)).Free();
             ValueHandle = null;
@@ -102,7 +94,7 @@ internal unsafe partial class Module1 {
     }
 
     internal static void _exit_callback() {
-        RunExitList(ay, az);
+        RunExitList(__onexitbegin_m, __onexitend_m);
     }
 
     // Calls the functions of an exit list, last registered first.

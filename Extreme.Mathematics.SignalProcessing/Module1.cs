@@ -10,17 +10,17 @@ internal unsafe partial class Module1 {
     [FixedAddressValueType]
     internal static int ExitSignaled;
     [FixedAddressValueType]
-    internal static b.Progress.State ProcessState;
+    internal static CrtImplementationDetails.Progress.State ProcessState;
     [FixedAddressValueType]
     internal static bool ExitPending;
     [FixedAddressValueType]
-    internal static b.Progress.State ThreadState;
+    internal static CrtImplementationDetails.Progress.State ThreadState;
     [FixedAddressValueType]
     internal static int UnloadRegistered;
     [FixedAddressValueType]
-    internal static b.Progress.State AppDomainState;
+    internal static CrtImplementationDetails.Progress.State AppDomainState;
     [FixedAddressValueType]
-    internal static b.Progress.State ModuleState;
+    internal static CrtImplementationDetails.Progress.State ModuleState;
     [FixedAddressValueType]
     internal static uint __exit_list_size_app_domain;
     [FixedAddressValueType]
@@ -151,12 +151,12 @@ internal unsafe partial class Module1 {
 
     [return: MarshalAs(UnmanagedType.U1)]
     internal static bool IsStartupInProgress() {
-        return bi() && !ah || bj() && !aj && __native_startup_state == __enative_startup_state.__uninitialized;
+        return IsDefaultDomain() && !DefaultDomainInitialized || IsDllMainStarted() && !NativeInitialized && __native_startup_state == __enative_startup_state.__uninitialized;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
     internal static bool IsInitialized() {
-        return ai;
+        return ModuleInitialized;
     }
 
     internal static void ClearUnloadRegistered() {
@@ -172,28 +172,28 @@ internal unsafe partial class Module1 {
     }
 
     internal static void ResetAppDomainState() {
-        AppDomainState = b.Progress.State.NotStarted;
+        AppDomainState = CrtImplementationDetails.Progress.State.NotStarted;
     }
 
     internal static void ResetThreadState() {
-        ThreadState = b.Progress.State.NotStarted;
+        ThreadState = CrtImplementationDetails.Progress.State.NotStarted;
     }
 
     internal static void ResetModuleState() {
-        ModuleState = b.Progress.State.NotStarted;
+        ModuleState = CrtImplementationDetails.Progress.State.NotStarted;
     }
 
     internal static void ResetProcessState() {
-        ProcessState = b.Progress.State.NotStarted;
+        ProcessState = CrtImplementationDetails.Progress.State.NotStarted;
     }
 
-    internal static void FailAppDomainInit(b.LanguageSupport* support) {
+    internal static void FailAppDomainInit(CrtImplementationDetails.LanguageSupport* support) {
         SetHandleTarget((NativeHandle*)support, "The C++ module failed to load while attempting to initialize the default appdomain.\n");
-        bm();
+        InitializeDefaultDomain();
     }
 
     [DebuggerStepThrough]
-    internal static void RegisterUnloadEvents(b.LanguageSupport* support) {
+    internal static void RegisterUnloadEvents(CrtImplementationDetails.LanguageSupport* support) {
         SetHandleTarget((NativeHandle*)support, "The C++ module failed to load during registration for the unload events.\n");
         RegisterUnloadHandler(new EventHandler(OnDomainUnload));
     }
@@ -204,13 +204,13 @@ internal unsafe partial class Module1 {
 
     internal static int OnNativeExit(void* cookie) {
         _exit_callback();
-        ah = false;
-        if (at) {
+        DefaultDomainInitialized = false;
+        if (CrtStarted) {
             _cexit();
             __native_startup_state = __enative_startup_state.__uninitialized;
-            at = false;
+            CrtStarted = false;
         }
-        aj = false;
+        NativeInitialized = false;
         return 0;
     }
 
@@ -218,22 +218,22 @@ internal unsafe partial class Module1 {
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     internal static void OnDomainUnload(object source, EventArgs arguments) {
         if (UnloadRegistered != 0 && Interlocked.Exchange(ref ExitSignaled, 1) == 0) {
-            bool isLast = Interlocked.Decrement(ref ak) == 0;
+            bool isLast = Interlocked.Decrement(ref DomainCount) == 0;
             _app_exit_callback();
             if (isLast) {
-                ce();
+                UninitializeModule();
             }
         }
     }
 
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     [DebuggerStepThrough]
-    internal static void ReleaseLockOnFailure(b.LanguageSupport* support, Exception innerException) {
+    internal static void ReleaseLockOnFailure(CrtImplementationDetails.LanguageSupport* support, Exception innerException) {
         try {
-            bool isLast = Interlocked.Decrement(ref ak) == 0;
+            bool isLast = Interlocked.Decrement(ref DomainCount) == 0;
             RunAppExitCallback();
             if (isLast) {
-                ce();
+                UninitializeModule();
             }
         } catch (Exception exception) {
             CombineExceptions(innerException, exception);
@@ -242,7 +242,7 @@ internal unsafe partial class Module1 {
 
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     [DebuggerStepThrough]
-    internal static void InitializeNativeModule(b.LanguageSupport* support) {
+    internal static void InitializeNativeModule(CrtImplementationDetails.LanguageSupport* support) {
         bool locked = false;
         RuntimeHelpers.PrepareConstrainedRegions();
         try {
@@ -250,10 +250,10 @@ internal unsafe partial class Module1 {
             RuntimeHelpers.PrepareConstrainedRegions();
             try {
             } finally {
-                Interlocked.Increment(ref ak);
+                Interlocked.Increment(ref DomainCount);
                 locked = true;
             }
-            cb(support);
+            InitializeModule(support);
         } catch (Exception exception) {
             if (locked) {
                 ReleaseLockOnFailure(support, exception);
@@ -262,12 +262,12 @@ internal unsafe partial class Module1 {
         }
     }
 
-    internal static b.LanguageSupport* AllocateHandle(b.LanguageSupport* support) {
+    internal static CrtImplementationDetails.LanguageSupport* AllocateHandle(CrtImplementationDetails.LanguageSupport* support) {
         AllocateGcHandle((NativeHandle*)support);
         return support;
     }
 
-    internal static void ReleaseHandle(b.LanguageSupport* support) {
+    internal static void ReleaseHandle(CrtImplementationDetails.LanguageSupport* support) {
         ReleaseGcHandle((NativeHandle*)support);
     }
 
@@ -309,13 +309,13 @@ internal unsafe partial class Module1 {
     [DebuggerStepThrough]
     internal static void SetValueHandle(object value) {
         ValueHandle = null;
-        cq(value);
+        AllocateValueHandle(value);
     }
 
     [DebuggerStepThrough]
     [return: MarshalAs(UnmanagedType.U1)]
     internal static bool HasValueHandle() {
-        return cr() != null;
+        return GetValueHandleTarget() != null;
     }
 
     [DebuggerStepThrough]
@@ -323,7 +323,7 @@ internal unsafe partial class Module1 {
         if (!HasValueHandle()) {
             object value = new object();
             ValueHandle = null;
-            cq(value);
+            AllocateValueHandle(value);
             LockDepth = 0;
         }
         LockDepth = LockDepth + 1;
@@ -333,18 +333,18 @@ internal unsafe partial class Module1 {
     internal static void ExitLockDepth() {
         LockDepth = LockDepth - 1;
         if (LockDepth == 0) {
-            cs();
+            FreeValueHandle();
         }
     }
 
     [DebuggerStepThrough]
     internal static void EnterValueMonitor() {
-        Monitor.Enter(cr());
+        Monitor.Enter(GetValueHandleTarget());
     }
 
     [DebuggerStepThrough]
     internal static void ExitValueMonitor() {
-        Monitor.Exit(cr());
+        Monitor.Exit(GetValueHandleTarget());
     }
 
     [DebuggerStepThrough]
@@ -352,7 +352,7 @@ internal unsafe partial class Module1 {
     internal static bool TryEnterValueMonitor() {
         bool entered = false;
         if (HasValueHandle()) {
-            Monitor.Enter(cr());
+            Monitor.Enter(GetValueHandleTarget());
             entered = true;
         }
         return entered;
@@ -363,7 +363,7 @@ internal unsafe partial class Module1 {
     internal static bool TryExitValueMonitor() {
         bool exited = false;
         if (HasValueHandle()) {
-            Monitor.Exit(cr());
+            Monitor.Exit(GetValueHandleTarget());
             exited = true;
         }
         return exited;
@@ -380,7 +380,7 @@ internal unsafe partial class Module1 {
     internal static void ExitLockDepthAgain() {
         LockDepth = LockDepth - 1;
         if (LockDepth == 0) {
-            cs();
+            FreeValueHandle();
         }
     }
 
@@ -389,9 +389,9 @@ internal unsafe partial class Module1 {
         int result = 0;
         if (EnsureAndCheckValueHandle()) {
             IntPtr block = Marshal.AllocHGlobal(128);
-            ay = (delegate*<void>*)_encode_pointer(block.ToPointer());
-            az = ay;
-            ax = 32u;
+            __onexitbegin_m = (delegate*<void>*)_encode_pointer(block.ToPointer());
+            __onexitend_m = __onexitbegin_m;
+            __exit_list_size_m = 32u;
             result = 1;
         }
         return result;
@@ -410,7 +410,7 @@ internal unsafe partial class Module1 {
 
     [DebuggerStepThrough]
     internal static ModuleHandle GetThisModuleHandle() {
-        return typeof(b.ThisModule).Module.ModuleHandle;
+        return typeof(CrtImplementationDetails.ThisModule).Module.ModuleHandle;
     }
 
     [DebuggerStepThrough]

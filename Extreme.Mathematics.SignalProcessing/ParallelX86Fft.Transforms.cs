@@ -79,7 +79,7 @@ namespace Extreme.Mathematics.SignalProcessing {
         }
 
         // Frees the descriptor and the blocks; safe to call again.
-        private void dm() {
+        private void FreeDescriptorAndBlocks() {
             if (handle != null) {
                 DFTI_DESCRIPTOR* descriptor = handle;
                 handle = null;

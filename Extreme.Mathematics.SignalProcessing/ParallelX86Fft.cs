@@ -31,7 +31,7 @@ namespace Extreme.Mathematics.SignalProcessing {
 
         private void DisposeCore() {
             if (!disposed) {
-                dm();
+                FreeDescriptorAndBlocks();
                 disposed = true;
             }
         }
@@ -45,7 +45,7 @@ namespace Extreme.Mathematics.SignalProcessing {
                 }
             } else {
                 try {
-                    dm();
+                    FreeDescriptorAndBlocks();
                 } finally {
                     base.Dispose(false);
                 }

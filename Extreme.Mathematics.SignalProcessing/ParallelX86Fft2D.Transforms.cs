@@ -88,7 +88,7 @@ namespace Extreme.Mathematics.SignalProcessing {
         }
 
         // Frees the descriptor and the blocks; safe to call again.
-        private void dp() {
+        private void FreeDescriptorAndBlocks() {
             if (handle != null) {
                 DFTI_DESCRIPTOR* descriptor = handle;
                 handle = null;

@@ -33,7 +33,7 @@ namespace Extreme.Mathematics.SignalProcessing {
 
         private void DisposeCore() {
             if (!disposed) {
-                dp();
+                FreeDescriptorAndBlocks();
                 disposed = true;
             }
         }
@@ -47,7 +47,7 @@ namespace Extreme.Mathematics.SignalProcessing {
                 }
             } else {
                 try {
-                    dp();
+                    FreeDescriptorAndBlocks();
                 } finally {
                     base.Dispose(false);
                 }
