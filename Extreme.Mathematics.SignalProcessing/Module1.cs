@@ -422,7 +422,7 @@ internal unsafe partial class Module1 {
     }
 
     internal static Extreme.Mathematics.DoubleComplex* AllocateComplexAligned(int count, void** start) {
-        *start = malloc((uint)(count * 16 + 15));
+        *start = malloc((uint)(count * sizeof(Extreme.Mathematics.DoubleComplex) + 15));
         if (*start == null) {
             throw new Exception();
         }
@@ -431,7 +431,7 @@ internal unsafe partial class Module1 {
     }
 
     internal static double* AllocateDoubleAligned(int count, void** start) {
-        *start = malloc((uint)(count * 8 + 15));
+        *start = malloc((uint)(count * sizeof(double) + 15));
         if (*start == null) {
             throw new Exception();
         }

@@ -4,15 +4,15 @@ using System.Runtime.InteropServices;
 namespace Extreme.Mathematics.SignalProcessing {
     public sealed unsafe partial class ParallelX86Fft : Fft, IDisposable {
         private bool disposed;
-        private global::DFTI_DESCRIPTOR* handle;
+        private DFTI_DESCRIPTOR* handle;
         private int inStride;
         private int outStride;
         private bool useStrides;
         private void* Xblock;
         private void* Yblock;
         private double* X;
-        private Extreme.Mathematics.DoubleComplex* cX;
-        private Extreme.Mathematics.DoubleComplex* cY;
+        private DoubleComplex* cX;
+        private DoubleComplex* cY;
 
         internal ParallelX86Fft(FftDomain domain, int length) : base(domain, length) {
             bool constructed = false;

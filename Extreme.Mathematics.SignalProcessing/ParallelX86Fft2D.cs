@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 namespace Extreme.Mathematics.SignalProcessing {
     public sealed unsafe partial class ParallelX86Fft2D : Fft2D, IDisposable {
         private bool disposed;
-        private global::DFTI_DESCRIPTOR* handle;
+        private DFTI_DESCRIPTOR* handle;
         private int inRowStride;
         private int outRowStride;
         private int inColumnStride;
@@ -13,8 +13,8 @@ namespace Extreme.Mathematics.SignalProcessing {
         private void* Xblock;
         private void* Yblock;
         private double* X;
-        private Extreme.Mathematics.DoubleComplex* cX;
-        private Extreme.Mathematics.DoubleComplex* cY;
+        private DoubleComplex* cX;
+        private DoubleComplex* cY;
 
         internal ParallelX86Fft2D(FftDomain domain, int length1, int length2) : base(domain, length1, length2) {
             bool constructed = false;
