@@ -85,7 +85,7 @@ Partial Public Class FoxCurveFitForm
         End Try
     End Sub
 
-    Private Sub frmCurveFit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FoxCurveFitForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             Dim pStatus = GetSpatialAnalystLicense()
             ' Without a checked-out Spatial Analyst license the form is hidden, the user is told,
@@ -271,16 +271,16 @@ Partial Public Class FoxCurveFitForm
             If IsNumeric(tbxNoData.Text) Then
                 ' A value beyond the Single range is clamped below.
                 m_NoData = CDbl(tbxNoData.Text)
-                Dim primeLow As Single = Single.Parse("-3.4E+38", Globalization.CultureInfo.InvariantCulture)
-                Dim primeHigh As Single = Single.Parse("3.4E+38", Globalization.CultureInfo.InvariantCulture)
+                Dim MinValue As Single = Single.Parse("-3.4E+38", Globalization.CultureInfo.InvariantCulture)
+                Dim MaxValue As Single = Single.Parse("3.4E+38", Globalization.CultureInfo.InvariantCulture)
                 ' The clamps sit just inside the Single range (about ±3.4028E+38).
-                If m_NoData > primeHigh Then
-                    tbxNoData.Text = primeHigh
-                    m_NoData = primeHigh
+                If m_NoData > MaxValue Then
+                    tbxNoData.Text = MaxValue
+                    m_NoData = MaxValue
                 End If
-                If m_NoData < primeLow Then
-                    tbxNoData.Text = primeLow
-                    m_NoData = primeLow
+                If m_NoData < MinValue Then
+                    tbxNoData.Text = MinValue
+                    m_NoData = MinValue
                 End If
             Else
                 ' Non-numeric input falls back to -999999999, the same value the Catch uses.

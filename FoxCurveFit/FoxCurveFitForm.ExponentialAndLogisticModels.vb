@@ -109,11 +109,11 @@ Partial Public Class FoxCurveFitForm
 
             ' c is still 0 here, so the cursor walks the first band only. Values for every band
             ' are read per pixel below, where c is reused as the band loop counter.
-            Dim b As ESRI.ArcGIS.DataSourcesRaster.IRawPixels = InputRBC.Item(c)
+            Dim InputRawPixels As ESRI.ArcGIS.DataSourcesRaster.IRawPixels = InputRBC.Item(c)
             ' The cursor yields 1x1 blocks, so each NextBlock call steps one pixel and writes that
             ' pixel's column and row into dcol and drow. The block itself is used only as a
             ' position marker.
-            InputPBC.InitByRawPixels(b, 1, 1)
+            InputPBC.InitByRawPixels(InputRawPixels, 1, 1)
             Dim InputPB As ESRI.ArcGIS.DataSourcesRaster.IPixelBlock3 = InputPBC.NextBlock(dcol, drow, 1, 1)
 
 
@@ -384,12 +384,12 @@ Partial Public Class FoxCurveFitForm
             Dim InputPBC As ESRI.ArcGIS.DataSourcesRaster.IPixelBlockCursor = New ESRI.ArcGIS.DataSourcesRaster.PixelBlockCursor
             Dim InputPixelValue As Object = Nothing
             Dim SkipBlock As Boolean = False
-            Dim ERM As NonlinearRegressionModel = Nothing
+            Dim LogRM As NonlinearRegressionModel = Nothing
             Dim ModelValue As Object = Nothing
 
 
-            Dim b As ESRI.ArcGIS.DataSourcesRaster.IRawPixels = InputRBC.Item(c)
-            InputPBC.InitByRawPixels(b, 1, 1)
+            Dim InputRawPixels As ESRI.ArcGIS.DataSourcesRaster.IRawPixels = InputRBC.Item(c)
+            InputPBC.InitByRawPixels(InputRawPixels, 1, 1)
             Dim InputPB As ESRI.ArcGIS.DataSourcesRaster.IPixelBlock3 = InputPBC.NextBlock(dcol, drow, 1, 1)
 
 
@@ -409,12 +409,12 @@ Partial Public Class FoxCurveFitForm
 
                 If SkipBlock = False Then
                     DepV = Vector.Create(VArray)
-                    ERM = GetUnivariateModel(DepV, Indv)
+                    LogRM = GetUnivariateModel(DepV, Indv)
 
-                    If ERM Is Nothing Then
+                    If LogRM Is Nothing Then
                         WritePixel(OutputRaster, dcol, drow, m_NoData, False)
                     Else
-                        ModelValue = GetLogisticRegressionModelValue(ERM, AnalysisType, ParameterIndex, ResidualErrorIndex, CIIndex)
+                        ModelValue = GetLogisticRegressionModelValue(LogRM, AnalysisType, ParameterIndex, ResidualErrorIndex, CIIndex)
                         If ModelValue Is Nothing Then
                             WritePixel(OutputRaster, dcol, drow, m_NoData, False)
                         Else

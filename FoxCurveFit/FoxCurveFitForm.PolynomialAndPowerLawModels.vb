@@ -191,8 +191,8 @@ Partial Public Class FoxCurveFitForm
     Private Sub PolynomialRegressionModel(InputRaster As ESRI.ArcGIS.DataSourcesRaster.IRaster2, AnalysisType As FoxCurveFitAnalysisType, ParameterIndex As Integer, ResidualErrorIndex As Integer, CIIndex As Integer)
         Try
             Dim pOutputRaster As ESRI.ArcGIS.DataSourcesRaster.IRaster2 = GetRasterByAnalysisType(AnalysisType, ParameterIndex, ResidualErrorIndex, CIIndex)
-            Dim pOutRasterPath As IDataset = pOutputRaster.RasterDataset
-            AddMsg("Starting Analysis: " + pOutRasterPath.BrowseName, True, True)
+            Dim pOutputDataset As IDataset = pOutputRaster.RasterDataset
+            AddMsg("Starting Analysis: " + pOutputDataset.BrowseName, True, True)
             Dim pRaster As IRasterBandCollection = InputRaster
             Dim pPnt As ESRI.ArcGIS.Geodatabase.IPnt = Nothing
             Dim C As Long = 0
@@ -249,7 +249,7 @@ Partial Public Class FoxCurveFitForm
                 ' of the block just fetched.
                 Call SetProgress(C, R)
             Loop
-            AddMsg("Finished Analysis: " + pOutRasterPath.BrowseName, True, True)
+            AddMsg("Finished Analysis: " + pOutputDataset.BrowseName, True, True)
         Catch ex As Exception
             LogError(ex)
         End Try

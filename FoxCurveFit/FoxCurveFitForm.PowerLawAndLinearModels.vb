@@ -38,12 +38,12 @@ Partial Public Class FoxCurveFitForm
             AddMsg("Starting Analysis: " & RasDS.BrowseName, True, True)
             Dim RasterBandCol As IRasterBandCollection = DirectCast(InputRaster, IRasterBandCollection)
             Dim pixelPnt As IPnt = Nothing
-            Dim xBlock As Long = 0
-            Dim yBlock As Long = 0
-            Dim zBlock As Long = 0
-            Dim xVector As Extreme.Mathematics.Vector = Nothing
-            Dim yVector As Extreme.Mathematics.Vector = GetIndependentVector()
-            Dim xValues(dgvInputs.Rows.Count - 1) As Double
+            Dim BandIndex As Long = 0
+            Dim PixelColumn As Long = 0
+            Dim PixelRow As Long = 0
+            Dim DependentVector As Extreme.Mathematics.Vector = Nothing
+            Dim IndependentVector As Extreme.Mathematics.Vector = GetIndependentVector()
+            Dim PixelValues(dgvInputs.Rows.Count - 1) As Double
             Dim pCursor As IPixelBlockCursor = New PixelBlockCursorClass
             Dim pVal As Object = Nothing
 
@@ -53,20 +53,19 @@ Partial Public Class FoxCurveFitForm
 
             ' The cursor walks band 0 in 1x1 blocks only to step through cell positions. The
             ' values for every band are read per cell with GetPixelValue below.
-            Dim Rawpixels As IRawPixels = RasterBandCol.Item(xBlock)
+            Dim Rawpixels As IRawPixels = RasterBandCol.Item(BandIndex)
             pCursor.InitByRawPixels(Rawpixels, 1, 1)
-            ' NextBlock fills yBlock and zBlock with the column and row of the block it returns,
+            ' NextBlock fills PixelColumn and PixelRow with the position of the block it returns,
             ' so each pass of the loop handles exactly one cell. A Nothing block ends the walk.
-            Dim pBlock3 As IPixelBlock3 = DirectCast(pCursor.NextBlock(yBlock, zBlock, 1, 1), IPixelBlock3)
+            Dim pBlock3 As IPixelBlock3 = DirectCast(pCursor.NextBlock(PixelColumn, PixelRow, 1, 1), IPixelBlock3)
 
             Do Until pBlock3 Is Nothing
                 skipPixel = False
 
                 ' One band is read per row of dgvInputs, so band i is paired with the input value
-                ' on grid row i. xBlock, first used as band 0 above, is reused here as the band
-                ' index.
-                For xBlock = 0 To dgvInputs.Rows.Count - 1
-                    pVal = InputRaster.GetPixelValue(xBlock, yBlock, zBlock)
+                ' on grid row i.
+                For BandIndex = 0 To dgvInputs.Rows.Count - 1
+                    pVal = InputRaster.GetPixelValue(BandIndex, PixelColumn, PixelRow)
 
                     ' A Nothing value marks the cell as missing in that band. One missing band
                     ' sends the whole cell to m_NoData rather than fitting fewer points.
@@ -75,38 +74,38 @@ Partial Public Class FoxCurveFitForm
                         Exit For
                     End If
 
-                    xValues(xBlock) = pVal
+                    PixelValues(BandIndex) = pVal
                 Next
 
                 If skipPixel = False Then
-                    xVector = Extreme.Mathematics.Vector.Create(xValues)
+                    DependentVector = Extreme.Mathematics.Vector.Create(PixelValues)
                     ' The pixel values go in as the dependent vector and the grid input values as
-                    ' the independent one. xValues is shared by every cell, which holds because
+                    ' the independent one. PixelValues is shared by every cell, which holds because
                     ' all of its entries are overwritten before any fit is attempted.
-                    FoxRM = GetUnivariateModel(xVector, yVector)
+                    FoxRM = GetUnivariateModel(DependentVector, IndependentVector)
 
                     ' Nothing here means the fit threw or, with convergence required, did not
                     ' converge. Such cells get m_NoData.
                     If FoxRM Is Nothing Then
-                        WritePixel(OutputRaster, yBlock, zBlock, m_NoData, False)
+                        WritePixel(OutputRaster, PixelColumn, PixelRow, m_NoData, False)
                     Else
                         pixelData = GetPowerLawRegressionModelValue(FoxRM, AnalysisType, ParameterIndex, ResidualErrorIndex, CIIndex)
 
                         ' A statistic that comes back as Nothing is written as m_NoData instead.
                         If pixelData Is Nothing Then
-                            WritePixel(OutputRaster, yBlock, zBlock, m_NoData, False)
+                            WritePixel(OutputRaster, PixelColumn, PixelRow, m_NoData, False)
                         Else
-                            WritePixel(OutputRaster, yBlock, zBlock, pixelData, False)
+                            WritePixel(OutputRaster, PixelColumn, PixelRow, pixelData, False)
                         End If
                     End If
                 Else
-                    WritePixel(OutputRaster, yBlock, zBlock, m_NoData, False)
+                    WritePixel(OutputRaster, PixelColumn, PixelRow, m_NoData, False)
                 End If
 
-                pBlock3 = DirectCast(pCursor.NextBlock(yBlock, zBlock, 1, 1), IPixelBlock3)
+                pBlock3 = DirectCast(pCursor.NextBlock(PixelColumn, PixelRow, 1, 1), IPixelBlock3)
                 ' This is called after NextBlock, so progress reflects the position of the next
                 ' cell.
-                SetProgress(yBlock, zBlock)
+                SetProgress(PixelColumn, PixelRow)
             Loop
 
             AddMsg("Finished Analysis: " & RasDS.BrowseName, True, True)
@@ -312,49 +311,49 @@ Partial Public Class FoxCurveFitForm
             AddMsg("Starting Analysis: " & RasDS.BrowseName, True, True)
             Dim RasterBandCol As IRasterBandCollection = DirectCast(InputRaster, IRasterBandCollection)
             Dim pixelPnt As IPnt = Nothing
-            Dim xBlock As Long = 0
-            Dim yBlock As Long = 0
-            Dim zBlock As Long = 0
-            Dim xVector As Extreme.Mathematics.Vector = Nothing
-            Dim yVector As Extreme.Mathematics.Vector = GetIndependentVector()
-            Dim xValues(dgvInputs.Rows.Count - 1) As Double
+            Dim BandIndex As Long = 0
+            Dim PixelColumn As Long = 0
+            Dim PixelRow As Long = 0
+            Dim DependentVector As Extreme.Mathematics.Vector = Nothing
+            Dim IndependentVector As Extreme.Mathematics.Vector = GetIndependentVector()
+            Dim PixelValues(dgvInputs.Rows.Count - 1) As Double
             Dim pCursor As IPixelBlockCursor = New PixelBlockCursorClass
             Dim pVal As Object = Nothing
             Dim skipPixel As Boolean = False
             Dim SRM As SimpleRegressionModel = Nothing
             Dim iParamCount As Integer = 0
             Dim pixelData As Object = Nothing
-            Dim Rawpixels As IRawPixels = RasterBandCol.Item(xBlock)
+            Dim Rawpixels As IRawPixels = RasterBandCol.Item(BandIndex)
             pCursor.InitByRawPixels(Rawpixels, 1, 1)
-            Dim pBlock3 As IPixelBlock3 = DirectCast(pCursor.NextBlock(yBlock, zBlock, 1, 1), IPixelBlock3)
+            Dim pBlock3 As IPixelBlock3 = DirectCast(pCursor.NextBlock(PixelColumn, PixelRow, 1, 1), IPixelBlock3)
 
             Do Until pBlock3 Is Nothing
                 skipPixel = False
 
                 ' One band is read per grid row, in the same pairing as the power-law path.
-                For xBlock = 0 To dgvInputs.Rows.Count - 1
-                    pVal = InputRaster.GetPixelValue(xBlock, yBlock, zBlock)
+                For BandIndex = 0 To dgvInputs.Rows.Count - 1
+                    pVal = InputRaster.GetPixelValue(BandIndex, PixelColumn, PixelRow)
 
                     If pVal Is Nothing Then
                         skipPixel = True
                         Exit For
                     End If
 
-                    xValues(xBlock) = pVal
+                    PixelValues(BandIndex) = pVal
                 Next
 
                 If skipPixel = False Then
-                    xVector = Extreme.Mathematics.Vector.Create(xValues)
-                    SRM = GetUnivariateModel(xVector, yVector)
+                    DependentVector = Extreme.Mathematics.Vector.Create(PixelValues)
+                    SRM = GetUnivariateModel(DependentVector, IndependentVector)
 
                     pixelData = GetSimpleRegressionModelValue(SRM, AnalysisType, ParameterIndex, ResidualErrorIndex, CIIndex)
-                    WritePixel(OutputRaster, yBlock, zBlock, pixelData, False)
+                    WritePixel(OutputRaster, PixelColumn, PixelRow, pixelData, False)
                 Else
-                    WritePixel(OutputRaster, yBlock, zBlock, m_NoData, False)
+                    WritePixel(OutputRaster, PixelColumn, PixelRow, m_NoData, False)
                 End If
 
-                pBlock3 = DirectCast(pCursor.NextBlock(yBlock, zBlock, 1, 1), IPixelBlock3)
-                SetProgress(yBlock, zBlock)
+                pBlock3 = DirectCast(pCursor.NextBlock(PixelColumn, PixelRow, 1, 1), IPixelBlock3)
+                SetProgress(PixelColumn, PixelRow)
             Loop
 
             AddMsg("Finished Analysis: " & RasDS.BrowseName, True, True)
@@ -409,8 +408,8 @@ Partial Public Class FoxCurveFitForm
 
             ElseIf radPower.Checked = True Then
                 Dim NRM As NonlinearRegressionModel = New NonlinearRegressionModel(DependVector, IndVector)
-                Dim Expo As New FoxPowerLawCurve()
-                NRM.Curve = Expo
+                Dim PowerCurve As New FoxPowerLawCurve()
+                NRM.Curve = PowerCurve
                 SetNonLinearFitOptions(NRM)
                 NRM.Compute()
 

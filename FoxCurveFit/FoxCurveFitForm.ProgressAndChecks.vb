@@ -263,15 +263,15 @@ Partial Public Class FoxCurveFitForm
     Private Function HasCustomLowerbounds() As Boolean
         Try
 
-            Dim HasCustomConstraints As Boolean = False
+            Dim CustomLowerbounds As Boolean = False
             Dim DR As DataRow = Nothing
             For Each DR In dtFit.Rows
                 If Not (DR.Item(dcFitLowerBound) = "Default") Then
-                    HasCustomConstraints = True
+                    CustomLowerbounds = True
                 End If
             Next
 
-            Return HasCustomConstraints
+            Return CustomLowerbounds
 
         Catch ex As Exception
             LogError(ex)
@@ -284,15 +284,15 @@ Partial Public Class FoxCurveFitForm
     Private Function HasCustomUpperbounds() As Boolean
         Try
 
-            Dim HasCustomConstraints As Boolean = False
+            Dim CustomUpperbounds As Boolean = False
             Dim DR As DataRow = Nothing
             For Each DR In dtFit.Rows
                 If Not (DR.Item(dcFitUpperBound) = "Default") Then
-                    HasCustomConstraints = True
+                    CustomUpperbounds = True
                 End If
             Next
 
-            Return HasCustomConstraints
+            Return CustomUpperbounds
 
         Catch ex As Exception
             LogError(ex)

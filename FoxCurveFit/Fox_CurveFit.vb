@@ -311,18 +311,18 @@ Partial Public Class FoxCurveFitForm
     Private Sub LogError(ByVal E As Exception)
         Try
 
-            Dim m_MethodName As String
+            Dim MethodName As String
 
             'get current method name 
             Dim stackTrace As New StackTrace(E)
             ' The last frame of the exception's trace is the method that caught it, so that
             ' method's name is logged, not the one that threw.
             Dim stackFrame As StackFrame = stackTrace.GetFrame(stackTrace.FrameCount - 1)
-            m_MethodName = stackFrame.GetMethod().Name
+            MethodName = stackFrame.GetMethod().Name
 
             'ouput the line and info 
             Dim strExceptionInfo As String = "ERROR" & vbCrLf _
-                    & "Method:  " & m_MethodName & vbCrLf _
+                    & "Method:  " & MethodName & vbCrLf _
                     & "Message:  " & E.Message
 
 
