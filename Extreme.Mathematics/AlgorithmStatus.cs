@@ -9,12 +9,3 @@ namespace Extreme.Mathematics
 		EvaluationLimitExceeded = 2
 	}
 }
-
-namespace Extreme.Mathematics.Algorithms
-{
-	/// <summary>The same status under the name some callers use.</summary>
-	public static class IterativeAlgorithmStatus
-	{
-		public const AlgorithmStatus Converged = AlgorithmStatus.Converged;
-	}
-}

@@ -29,7 +29,7 @@ Partial Public Class FoxCurveFitForm
             Dim RetVal As Object = Nothing
             ' When convergence is required, an unconverged fit returns Nothing and the pixel is
             ' written as NoData. The logistic getter below has no such check.
-            If ERM.Optimizer.Status <> Extreme.Mathematics.Algorithms.IterativeAlgorithmStatus.Converged And chkRequireConvergence.Checked = True Then Return RetVal
+            If ERM.Optimizer.Status <> AlgorithmStatus.Converged And chkRequireConvergence.Checked = True Then Return RetVal
 
             Select Case AnalysisType
                 Case FoxCurveFitAnalysisType.Adjusted_R_Squared

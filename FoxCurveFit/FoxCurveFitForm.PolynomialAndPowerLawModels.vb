@@ -13,7 +13,6 @@ Imports ESRI.ArcGIS.Display
 Imports ESRI.ArcGIS.ADF
 
 Imports Extreme.Mathematics
-Imports Extreme.Mathematics.Algorithms
 Imports Extreme.Mathematics.Curves
 Imports Extreme.Statistics
 Imports Extreme.Statistics.Distributions
@@ -363,10 +362,10 @@ Partial Public Class FoxCurveFitForm
     Private Function GetPowerLawRegressionModelValue(ByVal PLRM As NonlinearRegressionModel, AnalysisType As FoxCurveFitAnalysisType, ParameterIndex As Integer, ResidualErrorIndex As Integer, CIIndex As Integer) As Object
         Try
             Dim Res As Object = Nothing
-            ' When convergence is required, any optimizer status other than -1 returns Nothing
-            ' before any statistic is read. Both operands of And are evaluated, so Status is read
-            ' even when the box is unchecked.
-            If Not (CInt(PLRM.Optimizer.Status) = -1) And chkRequireConvergence.Checked Then
+            ' When convergence is required, any optimizer status other than Converged returns
+            ' Nothing before any statistic is read. Both operands of And are evaluated, so Status is
+            ' read even when the box is unchecked.
+            If PLRM.Optimizer.Status <> AlgorithmStatus.Converged And chkRequireConvergence.Checked Then
                 Return Res
             End If
 

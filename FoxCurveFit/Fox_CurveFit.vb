@@ -11,7 +11,6 @@ Imports Extreme
 Imports Extreme.Mathematics.Optimization
 Imports Extreme.Statistics
 Imports Extreme.Mathematics
-Imports Extreme.Mathematics.Algorithms
 Imports Extreme.Mathematics.LinearAlgebra
 Imports Extreme.Mathematics.Curves
 

@@ -1,7 +1,6 @@
 using System;
 using System.Linq;
 using Extreme.Mathematics;
-using Extreme.Mathematics.Algorithms;
 using Extreme.Mathematics.Curves.Nonlinear;
 using Extreme.Statistics;
 using Xunit;
@@ -131,7 +130,7 @@ namespace Extreme.Tests
 			model.Optimizer.MaxIterations = 1;
 			model.Optimizer.InitialGuess = Vector.Create(new[] { 1.0, 10.0, 5.0, 2.0 });
 			model.Compute();
-			Assert.Equal(IterativeAlgorithmStatus.Converged, model.Optimizer.Status);
+			Assert.Equal(AlgorithmStatus.Converged, model.Optimizer.Status);
 			Assert.Equal(5.0, model.Curve.Parameters[2], 10);
 		}
 
