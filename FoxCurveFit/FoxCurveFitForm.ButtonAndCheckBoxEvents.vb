@@ -71,9 +71,7 @@ Partial Public Class FoxCurveFitForm
         ' Browse Button to Select Directory to Retrieve Grid Files and Store Results
         Try
 
-            Dim result As New DialogResult
-
-            result = DialogResult.Cancel
+            Dim result As DialogResult
 
             ' The path is cleared before the dialog opens, so cancelling leaves it empty rather
             ' than keeping the earlier folder.

@@ -131,9 +131,8 @@ Partial Public Class FoxCurveFitForm
 
     Private Sub TC_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TC.SelectedIndexChanged
         Try
-            ' Tab index 4 is the only tab where OK can be enabled. EnableOK separately checks that
-            ' pgSettings is the selected tab.
-            If TC.SelectedIndex = 4 Then
+            ' The settings tab is the only tab where OK can be enabled.
+            If TC.SelectedTab Is pgSettings Then
                 Call EnableOK()
             Else
                 btnOK.Enabled = False
@@ -284,13 +283,13 @@ Partial Public Class FoxCurveFitForm
                 End If
             Else
                 ' Non-numeric input falls back to -999999999, the same value the Catch uses.
-                tbxNoData.Text = CInt(-999999999)
+                tbxNoData.Text = -999999999
                 m_NoData = -999999999
             End If
 
         Catch ex As Exception
             LogError(ex)
-            tbxNoData.Text = CInt(-999999999)
+            tbxNoData.Text = -999999999
             m_NoData = -999999999
         End Try
     End Sub
@@ -395,11 +394,11 @@ Partial Public Class FoxCurveFitForm
                 For ParameterNumber = 0 To ParameterCount - 1
 
                     Dim parmRow As DataRow = dtParameters.NewRow()
-                    parmRow(0) = GetParameterName(ParameterNumber)
-                    parmRow(1) = False
-                    parmRow(2) = False
-                    parmRow(3) = False
-                    parmRow(4) = False
+                    parmRow(dcParmName) = GetParameterName(ParameterNumber)
+                    parmRow(dcParmValue) = False
+                    parmRow(dcParmSE) = False
+                    parmRow(dcParmPVal) = False
+                    parmRow(dcParmTStat) = False
                     dtParameters.Rows.Add(parmRow)
 
                     ' Linear and polynomial fits get no bound rows. dtFit stays empty, and
@@ -407,10 +406,10 @@ Partial Public Class FoxCurveFitForm
                     If radLinear.Checked = False And radPolynomial.Checked = False Then
 
                         Dim dtFitRow As DataRow = dtFit.NewRow()
-                        dtFitRow(0) = parmRow(0)
-                        dtFitRow(1) = "Default"
-                        dtFitRow(2) = "Default"
-                        dtFitRow(3) = "Default"
+                        dtFitRow(dcFitName) = parmRow(dcParmName)
+                        dtFitRow(dcFitLowerBound) = "Default"
+                        dtFitRow(dcFitUpperBound) = "Default"
+                        dtFitRow(dcFitInitialValue) = "Default"
                         dtFit.Rows.Add(dtFitRow)
 
                     End If
@@ -437,8 +436,8 @@ Partial Public Class FoxCurveFitForm
                 Dim i As Integer = 0
                 For i = 0 To DGVRowCount - 1
                     Dim dtResidualsRow As DataRow = dtResiduals.NewRow()
-                    dtResidualsRow(0) = False
-                    dtResidualsRow(1) = "Data Point " & (i + 1)
+                    dtResidualsRow(dcResidualCheck) = False
+                    dtResidualsRow(dcResidualName) = "Data Point " & (i + 1)
                     dtResiduals.Rows.Add(dtResidualsRow)
                 Next
             End If
@@ -528,30 +527,30 @@ Partial Public Class FoxCurveFitForm
             ' is skipped.
             If dgvFit.Rows.Count - 1 > 0 Then
                 For i = 0 To dgvFit.Rows.Count - 1
-                    ParmMinimum = dgvFit.Rows(i).Cells(1).Value
-                    ParmMaximum = dgvFit.Rows(i).Cells(2).Value
-                    ParmStartingValue = dgvFit.Rows(i).Cells(3).Value
+                    ParmMinimum = dgvFit.Rows(i).Cells(colFitLowerBound.Index).Value
+                    ParmMaximum = dgvFit.Rows(i).Cells(colFitUpperBound.Index).Value
+                    ParmStartingValue = dgvFit.Rows(i).Cells(colFitInitialValue.Index).Value
                     If IsNumeric(ParmMinimum) And IsNumeric(ParmMaximum) Then
                         ' Swap the bounds and re-read them so the start-value clamps below use the
                         ' corrected pair. For example, min 5, max 1, start 7 becomes min 1, max 5,
                         ' start 5.
                         If CDbl(ParmMinimum) > CDbl(ParmMaximum) Then
-                            dgvFit.Rows(i).Cells(1).Value = ParmMaximum
-                            dgvFit.Rows(i).Cells(2).Value = ParmMinimum
-                            ParmMinimum = dgvFit.Rows(i).Cells(1).Value
-                            ParmMaximum = dgvFit.Rows(i).Cells(2).Value
+                            dgvFit.Rows(i).Cells(colFitLowerBound.Index).Value = ParmMaximum
+                            dgvFit.Rows(i).Cells(colFitUpperBound.Index).Value = ParmMinimum
+                            ParmMinimum = dgvFit.Rows(i).Cells(colFitLowerBound.Index).Value
+                            ParmMaximum = dgvFit.Rows(i).Cells(colFitUpperBound.Index).Value
                         End If
                     End If
 
                     If IsNumeric(ParmMinimum) And IsNumeric(ParmStartingValue) Then
                         If CDbl(ParmStartingValue) < CDbl(ParmMinimum) Then
-                            dgvFit.Rows(i).Cells(3).Value = ParmMinimum
+                            dgvFit.Rows(i).Cells(colFitInitialValue.Index).Value = ParmMinimum
                         End If
                     End If
 
                     If IsNumeric(ParmMaximum) And IsNumeric(ParmStartingValue) Then
                         If CDbl(ParmStartingValue) > CDbl(ParmMaximum) Then
-                            dgvFit.Rows(i).Cells(3).Value = ParmMaximum
+                            dgvFit.Rows(i).Cells(colFitInitialValue.Index).Value = ParmMaximum
                         End If
                     End If
                 Next

@@ -291,7 +291,7 @@ Partial Public Class FoxCurveFitForm
                     returnValue = SRM.StandardError
                 Case FoxCurveFitAnalysisType.Residual_Error
                     ' Residuals holds one entry per observation, that is, per input band.
-                    returnValue = CType(SRM, LinearRegressionModel).Residuals.GetValue(ResidualErrorIndex)
+                    returnValue = SRM.Residuals.GetValue(ResidualErrorIndex)
                 Case FoxCurveFitAnalysisType.Residual_Sum_Of_Squares
                     returnValue = SRM.ResidualSumOfSquares
             End Select

@@ -309,9 +309,7 @@ Partial Public Class FoxCurveFitForm
             Dim R As DataRow = Nothing
             Dim Found As Boolean = False
             For Each R In dtRasterInputs.Rows
-                ' This matches on the third column by position, so the column order of
-                ' dtRasterInputs must not change.
-                If R(2) = Index Then
+                If R(dcCboIndex) = Index Then
                     Found = True
                     Exit For
                 End If

@@ -40,7 +40,6 @@ Partial Public Class FoxCurveFitForm
             RasWorkspace = MakeRasterWorkSpace(tbxDir.Text)
             Dim RasEnumDataset As IEnumDataset = RasWorkspace.Datasets(esriDatasetType.esriDTRasterDataset)
             Dim RasDS As IDataset = RasEnumDataset.Next
-            RasDataset = RasDS
             While Not RasDS Is Nothing
                 RasDataset = RasDS
                 ' The match is exact and case-sensitive, so a file named input.img would still be
