@@ -575,7 +575,6 @@ Partial Public Class FoxCurveFitForm
 #Region "dgv"
     Private Sub DGVRemoveRowSelection(ByRef DGV As DataGridView)
         Try
-            Dim i As Integer = 0
             Dim Row As DataGridViewRow = Nothing
             For Each Row In DGV.SelectedRows
                 Row.Selected = False

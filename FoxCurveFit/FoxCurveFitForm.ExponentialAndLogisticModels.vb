@@ -89,7 +89,6 @@ Partial Public Class FoxCurveFitForm
 
             ' The band collection is the stack, and band c holds input layer c.
             Dim InputRBC As ESRI.ArcGIS.DataSourcesRaster.IRasterBandCollection = InputRaster
-            Dim InputPNT As ESRI.ArcGIS.Geodatabase.IPnt = Nothing
             Dim c As Long = 0
             Dim dcol As Long = 0
             Dim drow As Long = 0
@@ -373,7 +372,6 @@ Partial Public Class FoxCurveFitForm
             AddMsg("Starting Analysis: " & OutputDataset.BrowseName, True, True)
 
             Dim InputRBC As ESRI.ArcGIS.DataSourcesRaster.IRasterBandCollection = InputRaster
-            Dim InputPNT As ESRI.ArcGIS.Geodatabase.IPnt = Nothing
             Dim c As Long = 0
             Dim dcol As Long = 0
             Dim drow As Long = 0

@@ -193,7 +193,6 @@ Partial Public Class FoxCurveFitForm
             Dim pOutputDataset As IDataset = pOutputRaster.RasterDataset
             AddMsg("Starting Analysis: " + pOutputDataset.BrowseName, True, True)
             Dim pRaster As IRasterBandCollection = InputRaster
-            Dim pPnt As ESRI.ArcGIS.Geodatabase.IPnt = Nothing
             Dim C As Long = 0
             Dim R As Long = 0
             Dim B As Long = 0

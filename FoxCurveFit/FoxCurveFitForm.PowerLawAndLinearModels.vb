@@ -37,7 +37,6 @@ Partial Public Class FoxCurveFitForm
             Dim RasDS As IDataset = DirectCast(OutputRaster.RasterDataset, IDataset)
             AddMsg("Starting Analysis: " & RasDS.BrowseName, True, True)
             Dim RasterBandCol As IRasterBandCollection = DirectCast(InputRaster, IRasterBandCollection)
-            Dim pixelPnt As IPnt = Nothing
             Dim BandIndex As Long = 0
             Dim PixelColumn As Long = 0
             Dim PixelRow As Long = 0
@@ -310,7 +309,6 @@ Partial Public Class FoxCurveFitForm
             Dim RasDS As IDataset = DirectCast(OutputRaster.RasterDataset, IDataset)
             AddMsg("Starting Analysis: " & RasDS.BrowseName, True, True)
             Dim RasterBandCol As IRasterBandCollection = DirectCast(InputRaster, IRasterBandCollection)
-            Dim pixelPnt As IPnt = Nothing
             Dim BandIndex As Long = 0
             Dim PixelColumn As Long = 0
             Dim PixelRow As Long = 0
@@ -321,7 +319,6 @@ Partial Public Class FoxCurveFitForm
             Dim pVal As Object = Nothing
             Dim skipPixel As Boolean = False
             Dim SRM As SimpleRegressionModel = Nothing
-            Dim iParamCount As Integer = 0
             Dim pixelData As Object = Nothing
             Dim Rawpixels As IRawPixels = RasterBandCol.Item(BandIndex)
             pCursor.InitByRawPixels(Rawpixels, 1, 1)

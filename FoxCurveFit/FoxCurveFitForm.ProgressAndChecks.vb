@@ -101,7 +101,6 @@ Partial Public Class FoxCurveFitForm
         Try
 
             Dim Row As DataRow = Nothing
-            Dim RasterName As String = ""
             Dim Count As Integer = 0
             For Each Row In dtRasterInputs.Rows
                 ' Detached rows are no longer in the table and are not counted.
@@ -401,8 +400,6 @@ Partial Public Class FoxCurveFitForm
             Dim C As Control = Nothing
             Dim CB As CheckBox = Nothing
             Dim DGV As DataGridView = Nothing
-            Dim Index As Integer = 0
-            Dim Msg As String = ""
 
             For Each C In panOutputs.Controls
 

@@ -26,7 +26,6 @@ Partial Public Class FoxCurveFitForm
         Try
             Dim RasDataset As IRasterDataset2
             Dim RasWorkspace As IWorkspace
-            Dim CIIndex As Long = 0
             Dim Raster As IRaster
             Dim RasterLayer As RasterLayer
             Dim RasStretch As IRasterStretch
