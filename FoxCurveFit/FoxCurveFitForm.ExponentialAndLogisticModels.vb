@@ -183,7 +183,7 @@ Partial Public Class FoxCurveFitForm
     ByVal R As ESRI.ArcGIS.Geodatabase.IRaster)
         Try
 
-            Dim defindex As Integer = 0
+            Dim RowIndex As Integer = 0
 
             'First do one time analysis options.
             If chkAdjustedRSquared.Checked = True Then
@@ -233,30 +233,30 @@ Partial Public Class FoxCurveFitForm
             ' the model's parameter order.
             If dtParameters.Rows.Count > 0 Then
                 Dim nr As DataRow = Nothing
-                For defindex = 0 To dtParameters.Rows.Count - 1
-                    nr = dtParameters.Rows(defindex)
+                For RowIndex = 0 To dtParameters.Rows.Count - 1
+                    nr = dtParameters.Rows(RowIndex)
                     ' CBool on an empty cell throws, which ends the whole batch at the outer Catch
                     ' and skips every later output.
                     If CBool(nr(dcParmValue)) = True Then
-                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_Value, defindex, 0, 0)
+                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_Value, RowIndex, 0, 0)
                         m_CurrentNumberOfOutputs += 1
                         SetPBValue(PBAnalysis, m_CurrentNumberOfOutputs, m_TotalNumberOfOutputs)
                     End If
 
                     If CBool(nr(dcParmPVal)) = True Then
-                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_p_Value, defindex, 0, 0)
+                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_p_Value, RowIndex, 0, 0)
                         m_CurrentNumberOfOutputs += 1
                         SetPBValue(PBAnalysis, m_CurrentNumberOfOutputs, m_TotalNumberOfOutputs)
                     End If
 
                     If CBool(nr(dcParmSE)) = True Then
-                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_standard_error, defindex, 0, 0)
+                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_standard_error, RowIndex, 0, 0)
                         m_CurrentNumberOfOutputs += 1
                         SetPBValue(PBAnalysis, m_CurrentNumberOfOutputs, m_TotalNumberOfOutputs)
                     End If
 
                     If CBool(nr(dcParmTStat)) = True Then
-                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_t_statistic, defindex, 0, 0)
+                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Parameter_t_statistic, RowIndex, 0, 0)
                         m_CurrentNumberOfOutputs += 1
                         SetPBValue(PBAnalysis, m_CurrentNumberOfOutputs, m_TotalNumberOfOutputs)
                     End If
@@ -267,10 +267,10 @@ Partial Public Class FoxCurveFitForm
                 Dim nr As DataRow = Nothing
                 ' The row position is passed as the residual index, which selects the residual of
                 ' that observation.
-                For defindex = 0 To dtResiduals.Rows.Count - 1
-                    nr = dtResiduals.Rows(defindex)
+                For RowIndex = 0 To dtResiduals.Rows.Count - 1
+                    nr = dtResiduals.Rows(RowIndex)
                     If CBool(nr(dcResidualCheck)) = True Then
-                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Residual_Error, 0, defindex, 0)
+                        LogisticRegressionModel(R, FoxCurveFitAnalysisType.Residual_Error, 0, RowIndex, 0)
                         m_CurrentNumberOfOutputs += 1
                         SetPBValue(PBAnalysis, m_CurrentNumberOfOutputs, m_TotalNumberOfOutputs)
                     End If

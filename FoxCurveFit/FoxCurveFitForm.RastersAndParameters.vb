@@ -546,13 +546,13 @@ Partial Public Class FoxCurveFitForm
                 Dim d0 As Double = CDbl(X)
                 ' ±3.4E+38 is just inside the single-precision range, so finite values beyond it
                 ' are clamped rather than overflowing. For example, 1E+40 is stored as 3.4E+38.
-                Dim dPositiveInf As Double = Double.Parse("3.4E+38", Globalization.CultureInfo.InvariantCulture)
-                Dim dNegativeInf As Double = Double.Parse("-3.4E+38", Globalization.CultureInfo.InvariantCulture)
+                Dim MaxValue As Double = Double.Parse("3.4E+38", Globalization.CultureInfo.InvariantCulture)
+                Dim MinValue As Double = Double.Parse("-3.4E+38", Globalization.CultureInfo.InvariantCulture)
                 If Not Double.IsNaN(d0) And Not Double.IsInfinity(d0) Then
-                    If d0 > dPositiveInf Then
-                        Return dPositiveInf
-                    ElseIf d0 < dNegativeInf Then
-                        Return dNegativeInf
+                    If d0 > MaxValue Then
+                        Return MaxValue
+                    ElseIf d0 < MinValue Then
+                        Return MinValue
                     Else
                         Return d0
                     End If

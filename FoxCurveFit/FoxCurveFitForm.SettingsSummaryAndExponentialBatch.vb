@@ -7,8 +7,6 @@ Imports ESRI.ArcGIS.DataSourcesRaster
 Partial Public Class FoxCurveFitForm
     Inherits System.Windows.Forms.Form
 
-#Region "Variables"
-#End Region
 #Region "Subs"
 #Region "Settings Summary"
     ''' <summary>

@@ -76,21 +76,12 @@ Partial Public Class FoxCurveFitForm
     Friend WithEvents chkRequireConvergence As System.Windows.Forms.CheckBox
 
     ' Class level variables
-    ' Array to store band nanes of composite raster
-    ' Raster band properties
-    ' Current number of raster that will data will be derived from
     ' Used to manage the length of time a DoEvents is run, in a loop
     Private m_DoEventsIntervalInSecounds As Int64
-    ' Input map
-    ' Input map document
-    ' Message text file stream
-    ' Message text file stream writter
-    ' No data value for output
     ' Text of a raster that currently has no independent variable value
     Private m_RasterWithOutIndependentVariableValue As String
     ' Fox TOC layers
     Private m_TOC As FoxTOCLayers
-    ' Total number of outcomes that will be created
     ' Is the form currently loading
     Private m_Loading As Boolean
     ''' <summary>
